@@ -5,6 +5,15 @@
 ''' </summary>
 <Serializable()> Public Structure MessageStructure
     Property Message As String
+    ''' <summary>
+    ''' The server's reply codes; assigned to Message they read as "0" to "3".
+    ''' </summary>
+    Public Enum Messages
+        ApprovedReservation = 0
+        AlreadyReserved = 1
+        AcceptedPokemon = 2
+        RejectedPokemon = 3
+    End Enum
 End Structure
 
 <Serializable()> Public Structure PokemonData
@@ -40,6 +49,13 @@ End Structure
 <Serializable()> Public Structure RequestPokemonInformation
     Property ID As String
     Property KeyOption As Options
+    ''' <summary>
+    ''' UI asks for the parsed details, DP for the raw file.
+    ''' </summary>
+    Public Enum Options
+        UI
+        DP
+    End Enum
 End Structure
 
 <Serializable()> Public Structure Information

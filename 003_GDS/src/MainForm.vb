@@ -154,11 +154,11 @@ Public Class MainForm
     Private Sub LV_Browse_pkm_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles LV_Browse_pkm.DoubleClick
         ' The list is disabled while the Tag-less placeholder is shown, so a selected item here
         ' normally has a Tag.
-        If LV_Browse_pkm.SelectedItems.Count > 0 Then BC.SendMessage(New DLL.RequestPokemonInformation With {.ID = LV_Browse_pkm.SelectedItems(0).Tag.ToString, .KeyOption = DLL.Options.Browse})
+        If LV_Browse_pkm.SelectedItems.Count > 0 Then BC.SendMessage(New DLL.RequestPokemonInformation With {.ID = LV_Browse_pkm.SelectedItems(0).Tag.ToString, .KeyOption = DLL.RequestPokemonInformation.Options.UI})
     End Sub
 #End Region
     Private Sub LV_Search_pkm_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles LV_Search_pkm.DoubleClick
-        If LV_Search_pkm.SelectedItems.Count > 0 Then BC.SendMessage(New DLL.RequestPokemonInformation With {.ID = LV_Search_pkm.SelectedItems(0).Tag.ToString, .KeyOption = DLL.Options.Browse})
+        If LV_Search_pkm.SelectedItems.Count > 0 Then BC.SendMessage(New DLL.RequestPokemonInformation With {.ID = LV_Search_pkm.SelectedItems(0).Tag.ToString, .KeyOption = DLL.RequestPokemonInformation.Options.UI})
     End Sub
     Private Sub tb_pkm_search_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tb_pkm_search.TextChanged
         ' A search needs at least 3 characters. The button also stays disabled while a search is

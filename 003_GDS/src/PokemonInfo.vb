@@ -158,7 +158,7 @@ Public Class PokemonInfo
     Private Sub btn_download_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_download.Click
         With MainFormParent.BC
             ' Unlike reserve and report, this leaves the window open.
-            .SendMessage(New DLL.RequestPokemonInformation With {.ID = OldData.InternalID, .KeyOption = DLL.Options.Reserve})
+            .SendMessage(New DLL.RequestPokemonInformation With {.ID = OldData.InternalID, .KeyOption = DLL.RequestPokemonInformation.Options.DP})
         End With
     End Sub
 End Class

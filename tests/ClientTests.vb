@@ -1,0 +1,37 @@
+Public Class ClientTests
+
+    <Fact>
+    Public Sub GenerateCodeIsSevenHexCharactersThatDependOnThePassword()
+        Using Form As New GDS.MainForm
+            Assert.Equal("e654859", Form.GenerateCode("trainer", "secret1"))
+            Assert.Equal("e5d3659", Form.GenerateCode("trainer", "secret2"))
+        End Using
+    End Sub
+
+    Private Function Sorted(ByVal Order As SortOrder, ParamArray Values As String()) As String()
+        Dim Items As New List(Of ListViewItem)
+        For Each Value In Values
+            Items.Add(New ListViewItem(New String() {"row", Value}))
+        Next
+        Dim Sorter As New GDS.clsListviewSorter(1, Order)
+        Items.Sort(Function(x, y) Sorter.Compare(x, y))
+        Return Items.Select(Function(i) i.SubItems(1).Text).ToArray
+    End Function
+
+    <Fact>
+    Public Sub SorterOrdersNumbersByValue()
+        Assert.Equal({"2", "10", "100"}, Sorted(SortOrder.Ascending, "10", "100", "2"))
+        Assert.Equal({"100", "10", "2"}, Sorted(SortOrder.Descending, "10", "100", "2"))
+    End Sub
+
+    <Fact>
+    Public Sub SorterOrdersDatesByTime()
+        Assert.Equal({"2019-12-31", "2020-01-15", "2020-02-01"}, Sorted(SortOrder.Ascending, "2020-02-01", "2019-12-31", "2020-01-15"))
+    End Sub
+
+    <Fact>
+    Public Sub SorterOrdersOtherTextAlphabeticallyAndMixedAsText()
+        Assert.Equal({"10", "Abra", "bulbasaur"}, Sorted(SortOrder.Ascending, "bulbasaur", "Abra", "10"))
+        Assert.Equal({"bulbasaur", "Abra", "10"}, Sorted(SortOrder.Descending, "bulbasaur", "Abra", "10"))
+    End Sub
+End Class
