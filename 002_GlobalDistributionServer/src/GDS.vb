@@ -13,8 +13,8 @@ Partial Public Class GDS
     Private ReservationHandler As New ReservationHandler
     Public BanHandler As New IPBanHandler
     ''' <summary>
-    ''' As a background thread it does not keep the process running after the window closes. It is
-    ''' created once and a Thread can only be started once, so Start works only once per GDS.
+    ''' As a background thread it does not keep the process running after the window closes. A
+    ''' Thread can only be started once, so Start builds a new one each time.
     ''' </summary>
     Private AcceptingThread As New Threading.Thread(AddressOf ListeningThread) With {.IsBackground = True}
     Private IncomingClient As TcpClient
@@ -55,7 +55,15 @@ Partial Public Class GDS
 
     Public Sub Start()
         Listener.Start()
+        AcceptingThread = New Threading.Thread(AddressOf ListeningThread) With {.IsBackground = True}
         AcceptingThread.Start()
+    End Sub
+
+    ''' <summary>
+    ''' Stops listening, which ends the accept loop; connected clients stay.
+    ''' </summary>
+    Public Sub [Stop]()
+        Listener.Stop()
     End Sub
 
     Public Function ReturnClients() As List(Of String)

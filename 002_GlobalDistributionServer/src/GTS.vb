@@ -79,6 +79,7 @@ Public Class GTS
             If Directory.Exists(value) Then
                 Me._pkmfolderlist.Clear()
                 Me._pkmfolderlist.AddRange(Directory.GetFiles(value, "*.pkm"))
+                Me._pkmfolderlist.Sort()
                 Me._pokemonfolder = value
             End If
         End Set
@@ -146,6 +147,11 @@ Public Class GTS
         End Try
         _saea.Dispose()
         _gtsserver.Close()
+        ' A closed socket and an ended thread cannot start again, so the next Start gets new ones.
+        _gtsserver = New Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
+        _gtsserver.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.ReuseAddress, 1)
+        _loopthread = New Threading.Thread(AddressOf ListenLoop)
+        _saea = New SocketAsyncEventArgs
     End Sub
 
     Private Sub ListenLoop()
@@ -415,6 +421,7 @@ Public Class GTS
 
 
                     Log(ipaddr & " is checking for a reservation.")
+                    currentDataFileName = String.Empty
 
                     'First check if IP address has a reservation
                     CheckForReservation(sk.RemoteEndPoint.ToString())

@@ -1,0 +1,118 @@
+Imports System.IO
+Imports DLL
+
+''' <summary>
+''' The GDS over TCP 666, with the client program's BackendClass as the client.
+''' </summary>
+<Collection("Servers")>
+Public Class GdsTests
+    Private ReadOnly Servers As ServerFixture
+
+    Public Sub New(ByVal servers As ServerFixture)
+        Me.Servers = servers
+    End Sub
+
+    <Fact>
+    Public Sub StopEndsListeningAndStartListensAgain()
+        Servers.Server.Stop()
+        Servers.WaitForLog("Error! Restart the GDS!")
+        Threading.Thread.Sleep(300)
+        Assert.Throws(Of Net.Sockets.SocketException)(Function() New Net.Sockets.TcpClient("127.0.0.1", 666))
+        Servers.Server.Start()
+        Using Again As RawClient = Servers.Connect("127.0.0.7")
+            Assert.Contains("127.0.0.7", Servers.Server.ReturnClients)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PingIsAnsweredWithFive()
+        Dim Answered As New Threading.ManualResetEventSlim
+        Dim Handler = Sub(Sender As Object, Message As String) If Message = "5" Then Answered.Set()
+        AddHandler Servers.Client.MessageFromServer, Handler
+        Servers.Client.SendMessage(New MessageStructure With {.Message = "0"})
+        Servers.WaitForLog("Ping check from 127.0.0.1")
+        Assert.True(Answered.Wait(5000))
+        RemoveHandler Servers.Client.MessageFromServer, Handler
+    End Sub
+
+    <Fact>
+    Public Sub SearchFindsByNameAndTheFullListHoldsEveryEntry()
+        Servers.Client.SendMessage(New SearchRequest With {.Search = True, .Name = "PIKA"})
+        Dim Found = Servers.NextReply(Of Global.GDS.BackendClass.SearchResultObject)()
+        Assert.True(Found.IsSearch)
+        Assert.Equal({String.Format("pikachu|{0}|127.0.0.1|Pikachu", Servers.IDOf("Pikachu.pkm"))}, Found.Result)
+
+        Servers.Client.SendMessage(New SearchRequest With {.Search = False})
+        Dim All = Servers.NextReply(Of Global.GDS.BackendClass.SearchResultObject)()
+        Assert.False(All.IsSearch)
+        Assert.Contains(String.Format("mew|{0}|127.0.0.1|Mew", Servers.IDOf("Mew.pkm")), All.Result)
+        Assert.Contains(String.Format("pikachu|{0}|127.0.0.1|Pikachu", Servers.IDOf("Pikachu.pkm")), All.Result)
+    End Sub
+
+    <Fact>
+    Public Sub DetailsAndRawFileOfAnEntry()
+        Dim ID As String = Servers.IDOf("Mew.pkm")
+        Servers.Client.SendMessage(New RequestPokemonInformation With {.ID = ID, .KeyOption = RequestPokemonInformation.Options.UI})
+        Dim Details = Servers.NextReply(Of Information)()
+        Assert.Equal(ID, Details.InternalID)
+        Assert.Equal("Mew", Details.Name)
+        Assert.Equal(5, Details.Level)
+
+        Servers.Client.SendMessage(New RequestPokemonInformation With {.ID = ID, .KeyOption = RequestPokemonInformation.Options.DP})
+        Dim Raw = Servers.NextReply(Of PokemonData)()
+        Assert.Equal(PkmFile.Mew, Raw.PokemonData)
+        Assert.Equal("mew", Raw.PokemonName)
+    End Sub
+
+    <Fact>
+    Public Sub ReservationIsKeptUnlessOverwritten()
+        Dim Request As String = Path.Combine(Servers.Folder, "UserRequests", "127.0.0.1.txt")
+        Try
+            Servers.Client.SendMessage(New ReservePokemon With {.ID = Servers.IDOf("Mew.pkm")})
+            Assert.Equal("0", Servers.NextReply(Of String)())
+            Servers.Client.SendMessage(New ReservePokemon With {.ID = Servers.IDOf("Pikachu.pkm")})
+            Assert.Equal("1", Servers.NextReply(Of String)())
+            Assert.Equal(Servers.IDOf("Mew.pkm"), File.ReadAllLines(Request)(0))
+            Servers.Client.SendMessage(New ReservePokemon With {.ID = Servers.IDOf("Pikachu.pkm"), .Overwrite = True})
+            Assert.Equal("0", Servers.NextReply(Of String)())
+            Assert.Equal(Servers.IDOf("Pikachu.pkm"), File.ReadAllLines(Request)(0))
+        Finally
+            File.Delete(Request)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub UploadIsStoredOnceAndRefusedWhileUploadsAreOff()
+        Dim Data As Byte() = PkmFile.Build(6, 77, {1, 1, 1, 1, 1, 1}, {53US, 0US, 0US, 0US}, "Zard", "Blue", 36)
+        Dim Upload As New PokemonData With {.ID = "0123456789abcdef0123456789abcdef", .PokemonName = "Zard", .PokemonData = Data}
+        Servers.Client.SendMessage(Upload)
+        Assert.Equal("2", Servers.NextReply(Of String)())
+        Servers.Client.SendMessage(New SearchRequest With {.Search = True, .Name = "zard"})
+        Assert.Equal({String.Format("zard|{0}|127.0.0.1|Charizard", Upload.ID)}, Servers.NextReply(Of Global.GDS.BackendClass.SearchResultObject)().Result)
+        Servers.Client.SendMessage(Upload)
+        Assert.Equal("3", Servers.NextReply(Of String)())
+
+        Servers.Server.EnableUploads = False
+        Try
+            Servers.Client.SendMessage(New PokemonData With {.ID = "fedcba9876543210fedcba9876543210", .PokemonName = "Other", .PokemonData = Data})
+            Assert.Equal("3", Servers.NextReply(Of String)())
+        Finally
+            Servers.Server.EnableUploads = True
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ChatJoinMessagesAndLeaveReachTheOthers()
+        Using Other As RawClient = Servers.Connect("127.0.0.2")
+            Other.Send(New IndividualPerson With {.person = "other!1", .login = True})
+            Other.NextOf(Of FullList)(Function(List) List.userlist.Contains("other!1"))
+            Servers.Client.SendMessage(New IndividualPerson With {.person = "tester!2", .login = True})
+            Other.NextOf(Of IndividualPerson)(Function(Person) Person.person = "tester!2" AndAlso Person.login)
+            Servers.Client.SendMessage(New ChatMessage With {.sender = "tester!2", .message = "hello"})
+            Other.NextOf(Of ChatMessage)(Function(Message) Message.message = "hello")
+            Servers.Client.SendMessage(New IndividualPerson With {.person = "tester!2", .login = False})
+            Other.NextOf(Of ChatMessage)(Function(Message) Message.message = "tester!2 has left the chatroom.")
+        End Using
+    End Sub
+
+End Class
