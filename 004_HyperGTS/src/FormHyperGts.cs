@@ -165,7 +165,7 @@ namespace HyperGTS
 					if (this.RB_GTS_SendOne.Checked)
 					{
 						this.GtsLog("Individual Distribution Mode Activated.");
-						this._gts.DistributionMode = GTS.ModeType.OneAtaTime;
+						this._gts.DistributionMode = GTS.ModeType.Invididual;
 						this._gts.PokemonFile = this.TB_GTS_SendPKMN.Text;
 					}
 					if (this.RB_GTS_SendFolder.Checked)
@@ -173,12 +173,12 @@ namespace HyperGTS
 						if (this.CB_RANDOMIZE.Checked)
 						{
 							this.GtsLog("Randomized Distribution Mode Activated.");
-							this._gts.DistributionMode = GTS.ModeType.RandomPokemon;
+							this._gts.DistributionMode = GTS.ModeType.RandomFolder;
 						}
 						else
 						{
 							this.GtsLog("Alphabetical Distribution Mode Activated.");
-							this._gts.DistributionMode = GTS.ModeType.Alphabetically;
+							this._gts.DistributionMode = GTS.ModeType.Folder;
 						}
 						this._gts.PokemonFolder = this.TB_GTS_SendPKMN.Text;
 					}
