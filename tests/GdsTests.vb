@@ -102,6 +102,21 @@ Public Class GdsTests
     End Sub
 
     <Fact>
+    Public Sub AnOfficialFileUploadedAgainIsRefused()
+        Dim Official As String = Path.Combine(Servers.Folder, "PokemonFiles", "Pikachu.pkm")
+        Dim ClientID As String = Servers.Client.MD5CalcFile(Official)
+        Assert.Equal(ClientID, Servers.IDOf("Pikachu.pkm"))
+        Servers.Client.SendMessage(New PokemonData With {.ID = ClientID, .PokemonName = "Pikachu", .PokemonData = File.ReadAllBytes(Official)})
+        Assert.Equal("3", Servers.NextReply(Of String)())
+    End Sub
+
+    <Fact>
+    Public Sub AReportIsLogged()
+        Servers.Client.SendMessage(New ReportPokemon With {.ID = "abc123"})
+        Servers.WaitForLog("127.0.0.1 has reported the Pokemon with the ID: abc123")
+    End Sub
+
+    <Fact>
     Public Sub ChatJoinMessagesAndLeaveReachTheOthers()
         Using Other As RawClient = Servers.Connect("127.0.0.2")
             Other.Send(New IndividualPerson With {.person = "other!1", .login = True})
@@ -115,4 +130,20 @@ Public Class GdsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub KickDisconnectsAndLogoutEndsTheChatOfTheSelectedClient()
+        Dim Clients = Servers.Server.GetClientHandler
+        Using Chatter As RawClient = Servers.Connect("127.0.0.3"), Watcher As RawClient = Servers.Connect("127.0.0.4")
+            Chatter.Send(New IndividualPerson With {.person = "chatter!1", .login = True})
+            Watcher.Send(New IndividualPerson With {.person = "watcher!1", .login = True})
+            Watcher.NextOf(Of IndividualPerson)(Function(Person) Person.person = "chatter!1" AndAlso Person.login)
+            Clients.LogoutClient("127.0.0.3")
+            Watcher.NextOf(Of IndividualPerson)(Function(Person) Person.person = "chatter!1" AndAlso Not Person.login)
+            Assert.Contains("127.0.0.3", Clients.ReturnIPList)
+
+            Clients.KickClient("127.0.0.3")
+            Assert.DoesNotContain("127.0.0.3", Clients.ReturnIPList)
+            Assert.Contains("127.0.0.4 (watcher!1)", Clients.ReturnIPList)
+        End Using
+    End Sub
 End Class

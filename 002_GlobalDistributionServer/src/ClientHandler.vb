@@ -87,6 +87,26 @@ Public Class ClientHandler
 
     End Sub
 
+    ''' <summary>
+    ''' Disconnects the client as if its connection had died.
+    ''' </summary>
+    Public Sub KickClient(ByVal IP As String)
+        Dim Client As Client = ReturnClient(IP)
+        If Client Is Nothing Then Exit Sub
+        ' Its read thread must not report the closed connection a second time.
+        RemoveHandler Client.ErrorOut, AddressOf ErrorHandler
+        Client.Dispose()
+        ErrorHandler(Client, New Exception(IP & " was kicked."))
+    End Sub
+
+    ''' <summary>
+    ''' Ends the client's chat session as its own logout does.
+    ''' </summary>
+    Public Sub LogoutClient(ByVal IP As String)
+        Dim Client As Client = ReturnClient(IP)
+        If Client IsNot Nothing AndAlso Client.Loggedin Then ClientChatHandler(Client, New IndividualPerson With {.person = Client.Username, .login = False})
+    End Sub
+
     Public Function ReturnIPList() As List(Of String)
         Dim IPList As New List(Of String)
         SyncLock ClientList

@@ -90,6 +90,18 @@ Public Class Form_ClientManager
         ClientLogin(IP, String.Empty)
     End Sub
 
+    Private Sub btn_kick_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btn_kick.Click
+        If LV_Users.SelectedItems.Count > 0 Then ClientHandler.KickClient(LV_Users.SelectedItems(0).Text)
+    End Sub
+
+    Private Sub btn_logoff_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btn_logoff.Click
+        If LV_Users.SelectedItems.Count > 0 Then ClientHandler.LogoutClient(LV_Users.SelectedItems(0).Text)
+    End Sub
+
+    Private Sub btn_refresh_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btn_refresh.Click
+        LoadUsers()
+    End Sub
+
     Private Sub LoadUsers()
 
         'empty list

@@ -253,6 +253,11 @@ Partial Public Class GDS
             End Select
         End If
 
+        If data.GetType Is GetType(DLL.ReportPokemon) Then
+            Dim Report As DLL.ReportPokemon = data
+            Log(String.Format("{0} has reported the Pokemon with the ID: {1}", IP, Report.ID))
+        End If
+
         If data.GetType Is GetType(DLL.ChatMessage) Then
             Log(String.Format("Chat Message from {0}", IP))
             ClientHandler.SendChatMessage(data)

@@ -131,7 +131,7 @@ Public Class PokemonHandler
         ' Convert.ToInt32 throws OverflowException for streams longer than Integer.MaxValue. The
         ' stream passed in is closed here.
         Dim length As Integer = Convert.ToInt32(stream.Length)
-        Dim content(length) As Byte
+        Dim content(length - 1) As Byte
         stream.Read(content, 0, length)
         stream.Close()
 

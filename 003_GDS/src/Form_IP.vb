@@ -39,4 +39,8 @@ Public Class Form_IP
 
     End Sub
 
+    Private Sub btn_cancel_Click(sender As System.Object, e As System.EventArgs) Handles btn_cancel.Click
+        Me.Close()
+    End Sub
+
 End Class
