@@ -6,10 +6,10 @@ Namespace My
 		Private Sub MyApplication_Startup(sender As Object, e As Microsoft.VisualBasic.ApplicationServices.StartupEventArgs) Handles Me.Startup
 			' Skips the prompt only when auto-connect is on and an address is saved.
 			If My.Settings.AutoConnect AndAlso My.Settings.RemoteIP <> String.Empty Then
-				MainForm = MainForm
+				MainForm = Global.GDS.MainForm
 			Else
-				' Startup runs after OnCreateMainForm, so this replaces the main form with the
-				' address prompt.
+				' Startup runs before OnCreateMainForm, which is skipped once a main form is set
+				' here, so the address prompt opens first.
 				MainForm = Global.GDS.Form_IP
 			End If
 
