@@ -111,6 +111,11 @@ Public Class GtsTests
 
     <Fact>
     Public Sub ReceiveModeHasNothingToSendAndStoresAnUploadTheGdsFinds()
+        Gts.DistributionMode = GTS.ModeType.Invididual
+        Gts.PokemonFile = Path.Combine(Servers.Folder, "PokemonFiles", "Mew.pkm")
+        Gts.Start()
+        Assert.Equal(PkmFile.Mew, Served(Ask("result", 7, New Byte() {})))
+        Gts.Stop()
         Gts.DistributionMode = GTS.ModeType.Receive
         Gts.Start()
         Assert.Equal(New Byte() {5, 0}, Ask("result", 7, New Byte() {}))
