@@ -795,7 +795,6 @@ Partial Class PokemonInfo
         '
         'btn_report
         '
-        Me.btn_report.Enabled = False
         Me.btn_report.Location = New System.Drawing.Point(6, 152)
         Me.btn_report.Name = "btn_report"
         Me.btn_report.Size = New System.Drawing.Size(124, 23)
