@@ -1,7 +1,6 @@
 Imports System.Net
 Imports System.Net.Sockets
 Imports System.Net.NetworkInformation
-Imports System.Text.RegularExpressions
 
 ''' <summary>
 ''' The fake DNS: while it runs, every query on UDP port 53 is answered with fakeIP, so a DS that
@@ -86,7 +85,7 @@ Public Class DNS_Main
     End Function
 
     Public Function IsIPv4(ByVal ip As String) As Boolean
-        Return New Regex("^(25[0-5]|2[0-4][0-9]|[01]?[0-9][0-9]?)\.(25[0-5]|2[0-4][0-9]|[01]?[0-9][0-9]?)\.(25[0-5]|2[0-4][0-9]|[01]?[0-9][0-9]?)\.(25[0-5]|2[0-4][0-9]|[01]?[0-9][0-9]?)$").IsMatch(ip)
+        Return IPBanHandler.IsIPv4(ip)
     End Function
 
     Private Sub Log(ByVal message As String)

@@ -110,7 +110,7 @@ Public Class IPBanHandler
         End If
     End Sub
 
-    Private Function IsIPv4(ByVal ip As String) As Boolean
+    Friend Shared Function IsIPv4(ByVal ip As String) As Boolean
         Return New Regex("^(25[0-5]|2[0-4][0-9]|[01]?[0-9][0-9]?)\.(25[0-5]|2[0-4][0-9]|[01]?[0-9][0-9]?)\.(25[0-5]|2[0-4][0-9]|[01]?[0-9][0-9]?)\.(25[0-5]|2[0-4][0-9]|[01]?[0-9][0-9]?)$").IsMatch(ip)
     End Function
 #End Region
