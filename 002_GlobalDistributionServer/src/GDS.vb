@@ -14,7 +14,7 @@ Partial Public Class GDS
     Public BanHandler As New IPBanHandler
     ''' <summary>
     ''' As a background thread it does not keep the process running after the window closes. A
-    ''' Thread can only be started once, so Start builds a new one each time.
+    ''' Thread can only be started once, so Stop builds a new one for the next Start.
     ''' </summary>
     Private AcceptingThread As New Threading.Thread(AddressOf ListeningThread) With {.IsBackground = True}
     Private IncomingClient As TcpClient
@@ -55,7 +55,6 @@ Partial Public Class GDS
 
     Public Sub Start()
         Listener.Start()
-        AcceptingThread = New Threading.Thread(AddressOf ListeningThread) With {.IsBackground = True}
         AcceptingThread.Start()
     End Sub
 
@@ -64,6 +63,7 @@ Partial Public Class GDS
     ''' </summary>
     Public Sub [Stop]()
         Listener.Stop()
+        AcceptingThread = New Threading.Thread(AddressOf ListeningThread) With {.IsBackground = True}
     End Sub
 
     Public Function ReturnClients() As List(Of String)
