@@ -118,9 +118,10 @@ Public Class MainForm
 
     ''' <summary>
     ''' IsClosing is set before disposing BC, so a connection failure raised during shutdown skips
-    ''' the error dialog.
+    ''' the error dialog. Application.Exit raises FormClosing again, which then returns at once.
     ''' </summary>
     Private Sub MainForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        If IsClosing Then Exit Sub
         IsClosing = True
         BC.Dispose()
         Application.Exit()
