@@ -139,7 +139,12 @@ Public Class GdsTests
             Watcher.NextOf(Of IndividualPerson)(Function(Person) Person.person = "chatter!1" AndAlso Person.login)
             Clients.LogoutClient("127.0.0.3")
             Watcher.NextOf(Of IndividualPerson)(Function(Person) Person.person = "chatter!1" AndAlso Not Person.login)
-            Assert.Contains("127.0.0.3", Clients.ReturnIPList)
+            ' The client does not know it was logged out: its own logout is ignored, not raised as a
+            ' second leave, and it can log in again.
+            Chatter.Send(New IndividualPerson With {.person = "chatter!1", .login = False})
+            Chatter.Send(New IndividualPerson With {.person = "chatter!2", .login = True})
+            Assert.Equal("chatter!2", Watcher.NextOf(Of IndividualPerson)().person)
+            Assert.Contains("127.0.0.3 (chatter!2)", Clients.ReturnIPList)
 
             Clients.KickClient("127.0.0.3")
             Assert.DoesNotContain("127.0.0.3", Clients.ReturnIPList)

@@ -348,7 +348,7 @@ Public Class ClientHandler
                     'Check for a chat message first.
                     If bytes.GetType Is GetType(IndividualPerson) Then
                         Dim sendingallow As IndividualPerson = bytes
-                        If sendingallow.login = False Then
+                        If sendingallow.login = False AndAlso Loggedin Then
                             RaiseEvent ChatInformation(Me, New IndividualPerson With {.person = Username, .login = False}) 'LOGOUT
                             Username = String.Empty
                         ElseIf sendingallow.login = Join Then
