@@ -134,8 +134,9 @@ Public Class GdsTests
     Public Sub KickDisconnectsAndLogoutEndsTheChatOfTheSelectedClient()
         Dim Clients = Servers.Server.GetClientHandler
         Using Chatter As RawClient = Servers.Connect("127.0.0.3"), Watcher As RawClient = Servers.Connect("127.0.0.4")
-            Chatter.Send(New IndividualPerson With {.person = "chatter!1", .login = True})
             Watcher.Send(New IndividualPerson With {.person = "watcher!1", .login = True})
+            Watcher.NextOf(Of FullList)()
+            Chatter.Send(New IndividualPerson With {.person = "chatter!1", .login = True})
             Watcher.NextOf(Of IndividualPerson)(Function(Person) Person.person = "chatter!1" AndAlso Person.login)
             Clients.LogoutClient("127.0.0.3")
             Watcher.NextOf(Of IndividualPerson)(Function(Person) Person.person = "chatter!1" AndAlso Not Person.login)
