@@ -152,4 +152,25 @@ Public Class GdsTests
             Assert.Contains("127.0.0.4 (watcher!1)", Clients.ReturnIPList)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub DisposeClosesAChatterWithoutReportingItsLeaveOrAnError()
+        Dim Clients As New GlobalDistributionServer.ClientHandler
+        Dim Joined As New Threading.ManualResetEventSlim
+        Dim Reported As New Collections.Concurrent.ConcurrentQueue(Of String)
+        AddHandler Clients.ClientChatJoin, Sub(IP, Name) Joined.Set()
+        AddHandler Clients.ClientLeavesChat, Sub(IP) Reported.Enqueue("leave")
+        AddHandler Clients.ClientError, Sub(IP, ErrorData) Reported.Enqueue("error")
+        Dim Listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        Listener.Start()
+        Using Remote As New Net.Sockets.TcpClient("127.0.0.1", CType(Listener.LocalEndpoint, Net.IPEndPoint).Port)
+            Clients.AcceptClient(Listener.AcceptTcpClient)
+            Call New Runtime.Serialization.Formatters.Binary.BinaryFormatter().Serialize(Remote.GetStream, New IndividualPerson With {.person = "chatter!1", .login = True})
+            Assert.True(Joined.Wait(5000))
+            Clients.Dispose()
+            Threading.Thread.Sleep(1000)
+            Assert.Empty(Reported)
+        End Using
+        Listener.Stop()
+    End Sub
 End Class

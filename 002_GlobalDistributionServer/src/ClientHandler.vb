@@ -43,6 +43,7 @@ Public Class ClientHandler
 
     Public Sub Dispose()
         For i As Integer = ClientList.Count - 1 To 0 Step -1
+            RemoveHandler ClientList(i).ErrorOut, AddressOf ErrorHandler
             ClientList(i).Dispose()
         Next
     End Sub
