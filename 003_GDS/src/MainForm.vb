@@ -270,7 +270,7 @@ Public Class MainForm
         FullListEdit(e.userlist)
     End Sub
     Private Sub BC_ChatIndividual(ByVal sender As Object, ByVal e As DLL.IndividualPerson) Handles BC.ChatIndividual
-        If e.person <> HashName Then Individual(e)
+        If e.person <> String.Format("{0}!{1}", tb_user.Text, HashName) Then Individual(e)
     End Sub
     Private Sub BC_ChatMessage(ByVal sender As Object, ByVal e As DLL.ChatMessage) Handles BC.ChatMessage
         MessageHandler(e)
