@@ -8,6 +8,21 @@ Public Class ClientTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub AnObjectThatIsNoMessageFailsTheConnection()
+        Dim Listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        Listener.Start()
+        Dim Client As New GDS.BackendClass("127.0.0.1", CType(Listener.LocalEndpoint, Net.IPEndPoint).Port)
+        Dim Failed As New Threading.ManualResetEventSlim
+        AddHandler Client.ConnectionFailed, Sub(Sender, Ex) Failed.Set()
+        Client.Begin()
+        Using Server As Net.Sockets.TcpClient = Listener.AcceptTcpClient
+            Call New Runtime.Serialization.Formatters.Binary.BinaryFormatter().Serialize(Server.GetStream, New Version(1, 2))
+            Assert.True(Failed.Wait(5000))
+        End Using
+        Listener.Stop()
+    End Sub
+
     Private Function Sorted(ByVal Order As SortOrder, ParamArray Values As String()) As String()
         Dim Items As New List(Of ListViewItem)
         For Each Value In Values

@@ -19,7 +19,7 @@ Public Class DllTests
                                               .PkmIV = New DLL.Information.IV With {.Speed = "31"}}
         Dim Received As DLL.Information
         Using Stream As New MemoryStream
-            Dim Formatter As New BinaryFormatter
+            Dim Formatter As New BinaryFormatter With {.Binder = New DLL.MessageBinder}
             Formatter.Serialize(Stream, Sent)
             Stream.Position = 0
             Received = Formatter.Deserialize(Stream)
@@ -34,7 +34,7 @@ Public Class DllTests
     Public Sub RequestOptionTravelsWithTheRequest()
         Dim Received As DLL.RequestPokemonInformation
         Using Stream As New MemoryStream
-            Dim Formatter As New BinaryFormatter
+            Dim Formatter As New BinaryFormatter With {.Binder = New DLL.MessageBinder}
             Formatter.Serialize(Stream, New DLL.RequestPokemonInformation With {.ID = "abc", .KeyOption = DLL.RequestPokemonInformation.Options.DP})
             Stream.Position = 0
             Received = Formatter.Deserialize(Stream)

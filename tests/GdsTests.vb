@@ -127,6 +127,23 @@ Public Class GdsTests
             Other.NextOf(Of ChatMessage)(Function(Message) Message.message = "hello")
             Servers.Client.SendMessage(New IndividualPerson With {.person = "tester!2", .login = False})
             Other.NextOf(Of ChatMessage)(Function(Message) Message.message = "tester!2 has left the chatroom.")
+            Using Leaver As RawClient = Servers.Connect("127.0.0.5")
+                Leaver.Send(New IndividualPerson With {.person = "leaver!1", .login = True})
+                Other.NextOf(Of IndividualPerson)(Function(Person) Person.person = "leaver!1" AndAlso Person.login)
+            End Using
+            Other.NextOf(Of ChatMessage)(Function(Message) Message.message = "leaver!1 has disconnected from the server!")
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AnObjectThatIsNoMessageEndsTheConnection()
+        Using Stranger As RawClient = Servers.Connect("127.0.0.6")
+            Stranger.Send(New Version(1, 2))
+            Dim Deadline As Date = Date.Now.AddSeconds(5)
+            Do While Servers.Server.ReturnClients.Contains("127.0.0.6") AndAlso Date.Now < Deadline
+                Threading.Thread.Sleep(20)
+            Loop
+            Assert.DoesNotContain("127.0.0.6", Servers.Server.ReturnClients)
         End Using
     End Sub
 

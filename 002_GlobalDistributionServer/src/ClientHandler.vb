@@ -344,7 +344,7 @@ Public Class ClientHandler
 
             Try 'Blanket try catch, should only return on an error
                 While True 'Loops forever until the Tcp died
-                    Dim bytes As Object = New BinaryFormatter().Deserialize(m_Client.GetStream)
+                    Dim bytes As Object = New BinaryFormatter With {.Binder = New MessageBinder}.Deserialize(m_Client.GetStream)
 
                     'Check for a chat message first.
                     If bytes.GetType Is GetType(IndividualPerson) Then

@@ -98,11 +98,11 @@ Public Class BackendClass
 
             Do
                 'declare a new binary formater instance to convert objects from their streamed/serialized state
-                binaryFormater = New BinaryFormatter()
+                binaryFormater = New BinaryFormatter With {.Binder = New MessageBinder}
                 'deserialize the object
                 formatted = binaryFormater.Deserialize(TcpClient.GetStream)
                 'Async to handle the object class's specific handler :)
-                'This is why the message argument was not used here because technically any object can be passed through (if decorated properly)
+                'This is why the message argument was not used here because technically any message type can be passed through
                 Dim moo = New Threading.Thread(AddressOf GeneralHandling) With {.IsBackground = True}
                 moo.Start(formatted)
 
@@ -197,7 +197,7 @@ Public Class BackendClass
         If IsDisposed = True Then Exit Sub
         IsDisposed = True
         Try
-            InfiniteReaderThread.Abort()
+            If InfiniteReaderThread IsNot Thread.CurrentThread Then InfiniteReaderThread.Abort()
         Catch
         End Try
 
