@@ -74,7 +74,9 @@ Public Class ClientHandler
             AddHandler tempclient.Message, AddressOf MessageHandler
             AddHandler tempclient.ErrorOut, AddressOf ErrorHandler
             AddHandler tempclient.ChatInformation, AddressOf ClientChatHandler
-            ClientList.Add(tempclient)
+            SyncLock ClientList
+                ClientList.Add(tempclient)
+            End SyncLock
 
             RaiseEvent ClientLogin(tempclient.IP)
 
@@ -163,7 +165,9 @@ Public Class ClientHandler
     End Sub
 
     Private Sub ErrorHandler(ByVal sender As Client, ByVal ExceptionData As Exception)
-        ClientList.Remove(sender)
+        SyncLock ClientList
+            ClientList.Remove(sender)
+        End SyncLock
 
         If sender.Loggedin Then
             RaiseEvent ClientLeavesChat(sender.IP)
@@ -226,7 +230,9 @@ Public Class ClientHandler
     End Function
 
     Private Sub Log(ByVal data As String)
-        LogData.Add(Date.Now.ToShortTimeString & ": " & data)
+        SyncLock LogData
+            LogData.Add(Date.Now.ToShortTimeString & ": " & data)
+        End SyncLock
         RaiseEvent Logging(data)
     End Sub
 
@@ -427,7 +433,7 @@ Public Class ClientHandler
             BinFormatter = Nothing
 
             Try
-                readThread.Abort()
+                If readThread IsNot CurrentThread Then readThread.Abort()
             Catch
             End Try
 
