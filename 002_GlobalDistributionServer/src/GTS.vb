@@ -138,9 +138,11 @@ Public Class GTS
         ' We are going to use this for the stop button
         ' For the sockets we close them, for the threads,
         ' we'll kill them with dark hate dripping into our ..
-        For Each sock As Socket In _clientlist
-            sock.Close()
-        Next
+        SyncLock _clientlist
+            For Each sock As Socket In _clientlist
+                sock.Close()
+            Next
+        End SyncLock
         Try
             _loopthread.Abort()
         Catch ex As Exception
@@ -174,6 +176,7 @@ Public Class GTS
         _readyToAccept = True
         If Not client.SocketError = SocketError.Success Then Exit Sub
         Dim _newsocket As Socket = client.AcceptSocket
+        client.Dispose()
         Dim clientThread As New Thread(AddressOf Me.ThreadPoolHandler)
         clientThread.IsBackground = True
 
@@ -189,7 +192,9 @@ Public Class GTS
         Catch ex As Exception
             Log(ex.ToString)
         Finally
-            If _clientlist.Contains(sock) Then _clientlist.Remove(sock)
+            SyncLock _clientlist
+                If _clientlist.Contains(sock) Then _clientlist.Remove(sock)
+            End SyncLock
             sock.Close()
         End Try
     End Sub
@@ -201,7 +206,7 @@ Public Class GTS
         Dim [cbyte] As Byte
         Dim dbyte As Byte
 
-        pokemon = Nothing
+        pokemon = New Byte() {}
 
         If File.Exists(currentDataFileName) Then
 
@@ -213,7 +218,7 @@ Public Class GTS
                 Array.Resize(bin, 236)
             ElseIf bin.Length > 236 Then
                 Log("Error : incorrect file size !")
-                Exit Function
+                Return New Byte() {}
             End If
 
 
@@ -367,7 +372,7 @@ Public Class GTS
         Dim _random As New Random
 
         Select Case DistributionMode
-            Case ModeType.RandomFolder : Return _pkmfolderlist(_random.Next(0, _pkmfolderlist.Count))
+            Case ModeType.RandomFolder : If _pkmfolderlist.Count > 0 Then Return _pkmfolderlist(_random.Next(0, _pkmfolderlist.Count))
         End Select
 
         Return String.Empty
@@ -440,7 +445,7 @@ Public Class GTS
 
                             Case ModeType.Folder
                                 'give user the currentPokemon data
-                                currentDataFileName = _pkmfolderlist.Item(_currentPokemon)
+                                currentDataFileName = If(_pkmfolderlist.Count > 0, _pkmfolderlist.Item(_currentPokemon), String.Empty)
                                 Log(ipaddr & " will get " & Path.GetFileNameWithoutExtension(currentDataFileName))
                                 x = GetBin(currentDataFileName)
 
@@ -480,7 +485,7 @@ Public Class GTS
 
                         name = pkm.Name
                         Log(" * Sending " + name + " ( " + Path.GetFileName(currentDataFileName) + " )  to " + ipaddr)
-                        _pokemonSent += 1
+                        Interlocked.Increment(_pokemonSent)
 
                         RaiseEvent PokemonCount(_pokemonSent)
 
