@@ -119,12 +119,12 @@ Public Class GtsTests
         Gts.DistributionMode = GTS.ModeType.Receive
         Gts.Start()
         Assert.Equal(New Byte() {5, 0}, Ask("result", 7, New Byte() {}))
-        Dim Upload As Byte() = PkmFile.Build(150, 99, {31, 31, 31, 31, 31, 31}, {94US, 0US, 0US, 0US}, "Mewtwo", "Giovanni", 70)
+        Dim Upload As Byte() = PkmFile.Build(150, 99, {31, 31, 31, 31, 31, 31}, {94US, 0US, 0US, 0US}, "Psy", "Giovanni", 70)
         Assert.Equal(New Byte() {&HC, 0}, Ask("post", 7, HyperGTS.Pokemon.EncryptPokemon(Upload).Concat(New Byte(55) {}).ToArray))
 
         Servers.Client.SendMessage(New DLL.SearchRequest With {.Search = True, .Name = "mewtwo"})
         Dim ID As String = New PokemonHandler(New SearchHandler).CalculateID(Upload)
-        Assert.Equal({String.Format("mewtwo|{0}|127.0.0.1|Mewtwo", ID)}, Servers.NextReply(Of Global.GDS.BackendClass.SearchResultObject)().Result)
+        Assert.Equal({String.Format("mewtwo_psy|{0}|127.0.0.1|Mewtwo", ID)}, Servers.NextReply(Of Global.GDS.BackendClass.SearchResultObject)().Result)
     End Sub
 
     <Fact>

@@ -85,7 +85,6 @@ Public Class HyperInteract
         If pnk.IsNicknamed Then PkmData.PokemonName = String.Format("{0}_{1}", pnk.Name, pnk.Nickname) Else PkmData.PokemonName = pnk.Name
 
         pnk = Nothing
-        PkmData.PokemonName = New PokeHack.Pokemon(data).Name
 
         ' Data whose ID is already stored is not written again.
         If Not theHandler.CheckForExistingPokemon(PkmData.ID) Then theHandler.CreateNewPokemon(PkmData)
