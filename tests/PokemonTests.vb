@@ -43,6 +43,19 @@ Public Class PokemonTests
     End Sub
 
     <Fact>
+    Public Sub OneMakerNeverGivesTheSameStringTwice()
+        Dim Maker As New RandomStringMaker
+        Dim Made As New List(Of String)
+        Dim Making = Threading.Tasks.Task.Run(Sub()
+                                                  For i As Integer = 1 To 100
+                                                      Made.Add(Maker.GenerateString(1))
+                                                  Next
+                                              End Sub)
+        Assert.True(Making.Wait(5000))
+        Assert.Equal(100, Made.Distinct.Count)
+    End Sub
+
+    <Fact>
     Public Sub EncryptionShufflesTheBlocksAndDecryptionUndoesIt()
         Dim Plain As Byte() = PkmFile.Mew
         Dim Encrypted As Byte() = HyperGTS.Pokemon.EncryptPokemon(Plain)

@@ -12,13 +12,13 @@ Public Class RandomStringMaker
 
         ' Zero or negative length returns an empty string and records nothing in History.
         If length > 0 Then
-            Result.Append(ListChars(NewRandomizer.Next(0, ListChars.Count - 1)))
+            Result.Append(ListChars(NewRandomizer.Next(0, ListChars.Count)))
 
             ' Keeps appending until the result is at least the requested length and differs from
             ' every string this instance returned before.
             Do While History.Contains(Result.ToString) OrElse Result.Length < length
-                For i As Integer = 1 To length - 1
-                    Result.Append(ListChars(NewRandomizer.Next(0, ListChars.Count - 1)))
+                For i As Integer = 1 To Math.Max(length - 1, 1)
+                    Result.Append(ListChars(NewRandomizer.Next(0, ListChars.Count)))
                 Next
             Loop
 
