@@ -77,6 +77,7 @@ Partial Class Form_IP
         'Form_IP
         '
         Me.AcceptButton = Me.btn_save
+        Me.CancelButton = Me.btn_cancel
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(279, 65)

@@ -178,7 +178,7 @@ Public Class MainForm
             Invoke(New dDownload(AddressOf DownloadPokemonData), New Object() {data})
             Return
         Else
-            Dim save_dialog As New SaveFileDialog
+            Using save_dialog As New SaveFileDialog
             With save_dialog
                 .Title = "Save Pokémon Data"
                 .Filter = "Pokémon File|*.pkm"
@@ -188,6 +188,7 @@ Public Class MainForm
                     IO.File.WriteAllBytes(.FileName, data.PokemonData)
                 End If
             End With
+            End Using
         End If
     End Sub
     Private Sub ShowInfoWindow(ByVal information As DLL.Information)
@@ -252,7 +253,7 @@ Public Class MainForm
             rtb_chat.Invoke(New dMessageHandle(AddressOf MessageHandler), New Object() {data})
         Else
             AppendStyledText(String.Format("{0}: ", data.sender), FontStyle.Bold, rtb_chat, Color.DarkBlue)
-            AppendStyledText(String.Format("{0}{1}", data.message, Environment.NewLine), FontStyle.Regular, rtb_chat, Color.Black)
+            AppendStyledText(String.Format("{0}{1}", data.message, vbLf), FontStyle.Regular, rtb_chat, Color.Black)
             rtb_chat.ScrollToCaret()
         End If
     End Sub
@@ -518,8 +519,8 @@ Public Class MainForm
             Dim preName As String = String.Empty
             Debug.WriteLine(prenameraw.GetUpperBound(0))
             If prenameraw.GetUpperBound(0) > 1 Then
-                For counter As Integer = 0 To prenameraw.GetUpperBound(0) - 2
-                    preName = preName & prenameraw(counter) & "!"
+                For counter As Integer = 0 To prenameraw.GetUpperBound(0) - 1
+                    preName = preName & prenameraw(counter) & If(counter < prenameraw.GetUpperBound(0) - 1, "!", "")
                 Next
             Else
                 preName = prenameraw(0)
