@@ -135,9 +135,9 @@ namespace HyperGTS
             var secondsSince1970 = BitConverter.ToInt32(b, i + LinkerTimestampOffset);
             var dt = new DateTime(1970, 1, 1, 0, 0, 0);
             dt = dt.AddSeconds(secondsSince1970);
-            // Only the whole-hour part of the local UTC offset is added. The result has Kind
-            // Unspecified, and the caller's ToUniversalTime treats it as local time.
-            dt = dt.AddHours(TimeZone.CurrentTimeZone.GetUtcOffset(dt).Hours);
+            // The local UTC offset is added. The result has Kind Unspecified, and the caller's
+            // ToUniversalTime treats it as local time.
+            dt = dt.Add(TimeZone.CurrentTimeZone.GetUtcOffset(dt));
             return dt;
         }
 		private void Button1Click(object sender, EventArgs e)
