@@ -107,6 +107,12 @@ Public Class GtsTests
         Ask("delete", 7, New Byte() {})
         Assert.Equal(PkmFile.Mew, Served(Ask("result", 7, New Byte() {})))
         Assert.Equal(2, Gts.SentPokemon)
+        Ask("delete", 7, New Byte() {})
+        Gts.Stop()
+        File.Delete(Path.Combine(Folder, "b.pkm"))
+        Gts.PokemonFolder = Folder
+        Gts.Start()
+        Assert.Equal(PkmFile.Mew, Served(Ask("result", 7, New Byte() {})))
     End Sub
 
     <Fact>

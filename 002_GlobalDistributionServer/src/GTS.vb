@@ -80,6 +80,7 @@ Public Class GTS
                 Me._pkmfolderlist.Clear()
                 Me._pkmfolderlist.AddRange(Directory.GetFiles(value, "*.pkm"))
                 Me._pkmfolderlist.Sort()
+                If Me._currentPokemon >= Me._pkmfolderlist.Count Then Me._currentPokemon = 0
                 Me._pokemonfolder = value
             End If
         End Set
