@@ -17,7 +17,11 @@ Public Class ClientTests
         AddHandler Client.ConnectionFailed, Sub(Sender, Ex) Failed.Set()
         Client.Begin()
         Using Server As Net.Sockets.TcpClient = Listener.AcceptTcpClient
-            Call New Runtime.Serialization.Formatters.Binary.BinaryFormatter().Serialize(Server.GetStream, New Version(1, 2))
+            ' The client may close the connection before the whole object is written.
+            Try
+                Call New Runtime.Serialization.Formatters.Binary.BinaryFormatter().Serialize(Server.GetStream, New Version(1, 2))
+            Catch ex As IO.IOException
+            End Try
             Assert.True(Failed.Wait(5000))
         End Using
         Listener.Stop()

@@ -129,7 +129,7 @@ Public Class GdsTests
             Other.NextOf(Of ChatMessage)(Function(Message) Message.message = "tester!2 has left the chatroom.")
             Using Leaver As RawClient = Servers.Connect("127.0.0.5")
                 Leaver.Send(New IndividualPerson With {.person = "leaver!1", .login = True})
-                Other.NextOf(Of IndividualPerson)(Function(Person) Person.person = "leaver!1" AndAlso Person.login)
+                Leaver.NextOf(Of FullList)(Function(List) List.userlist.Contains("leaver!1"))
             End Using
             Other.NextOf(Of ChatMessage)(Function(Message) Message.message = "leaver!1 has disconnected from the server!")
         End Using
@@ -138,7 +138,11 @@ Public Class GdsTests
     <Fact>
     Public Sub AnObjectThatIsNoMessageEndsTheConnection()
         Using Stranger As RawClient = Servers.Connect("127.0.0.6")
-            Stranger.Send(New Version(1, 2))
+            ' The GDS may close the connection before the whole object is written.
+            Try
+                Stranger.Send(New Version(1, 2))
+            Catch ex As IOException
+            End Try
             Dim Deadline As Date = Date.Now.AddSeconds(5)
             Do While Servers.Server.ReturnClients.Contains("127.0.0.6") AndAlso Date.Now < Deadline
                 Threading.Thread.Sleep(20)
