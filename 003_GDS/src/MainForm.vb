@@ -519,9 +519,7 @@ Public Class MainForm
             Dim preName As String = String.Empty
             Debug.WriteLine(prenameraw.GetUpperBound(0))
             If prenameraw.GetUpperBound(0) > 1 Then
-                For counter As Integer = 0 To prenameraw.GetUpperBound(0) - 1
-                    preName = preName & prenameraw(counter) & If(counter < prenameraw.GetUpperBound(0) - 1, "!", "")
-                Next
+                preName = String.Join("!", prenameraw, 0, prenameraw.GetUpperBound(0))
             Else
                 preName = prenameraw(0)
             End If
