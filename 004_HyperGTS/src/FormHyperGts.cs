@@ -3,7 +3,6 @@ using System.IO;
 using System.Net;
 using System.Windows.Forms;
 using GlobalDistributionServer;
-using System.IO;
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.Drawing;
@@ -18,7 +17,7 @@ namespace HyperGTS
 		/// _gds and _dns are static and already built when this runs. Every form instance shares
 		/// them, and GTS receives them by ref.
 		/// </summary>
-		public FormHyperGts()//Constructor
+		public FormHyperGts()
 		{
 			this._gts = new GTS(ref FormHyperGts._gds, ref FormHyperGts._dns, 50);
 			this.InitializeComponent();
@@ -83,7 +82,7 @@ namespace HyperGTS
             }
         }
 
-		private void Form1Load(object sender, EventArgs e)
+		private void FormHyperGtsLoad(object sender, EventArgs e)
 		{
             if (_gds != null) _gds.GeneralLog += this.GdsLog;
             if (_dns != null) _dns.Logger += this.DnsLog;
@@ -140,14 +139,14 @@ namespace HyperGTS
             dt = dt.Add(TimeZone.CurrentTimeZone.GetUtcOffset(dt));
             return dt;
         }
-		private void Button1Click(object sender, EventArgs e)
+		private void BtGtsClick(object sender, EventArgs e)
 		{
-			string a = this.BT_GTS.Text.ToLower();
+			string caption = this.BT_GTS.Text.ToLower();
 			// The button caption is the only start/stop state. Both resource captions must
 			// lower-case to exactly "start gts" or "stop gts", or a click does nothing.
-			if (!(a == "start gts"))
+			if (caption != "start gts")
 			{
-				if (!(a == "stop gts"))
+				if (caption != "stop gts")
 				{
 					return;
 				}
@@ -249,7 +248,7 @@ namespace HyperGTS
 		/// <summary>
 		/// Clears the GDS log. It is wired to the "Clear GDS Log" link.
 		/// </summary>
-		private void LDnsClearLogLinkClicked(object sender, LinkLabelLinkClickedEventArgs e)
+		private void LlGdsClearLogLinkClicked(object sender, LinkLabelLinkClickedEventArgs e)
 		{
             LB_GDS_Log.Items.Clear();
 		}
@@ -319,9 +318,9 @@ namespace HyperGTS
             this.LB_GTS_Log = new System.Windows.Forms.ListBox();
             this.OFD_SendPKMN = new System.Windows.Forms.OpenFileDialog();
             this.FBD_GTS_SendFolder = new System.Windows.Forms.FolderBrowserDialog();
-            this.LL_GDS_clearLog = new System.Windows.Forms.GroupBox();
+            this.GB_GDS = new System.Windows.Forms.GroupBox();
             this.BT_GDSOPTIONS = new System.Windows.Forms.Button();
-            this.L_DNS_clearLog = new System.Windows.Forms.LinkLabel();
+            this.LL_GDS_clearLog = new System.Windows.Forms.LinkLabel();
             this.BT_GDSUSRMGR = new System.Windows.Forms.Button();
             this.LB_GDS_Log = new System.Windows.Forms.ListBox();
             this.BT_STOPGDS = new System.Windows.Forms.Button();
@@ -343,7 +342,7 @@ namespace HyperGTS
             this.groupBox2.SuspendLayout();
             this.groupBox1.SuspendLayout();
             this.GB_DM.SuspendLayout();
-            this.LL_GDS_clearLog.SuspendLayout();
+            this.GB_GDS.SuspendLayout();
             this.groupBox3.SuspendLayout();
             this.GB_CREDITS.SuspendLayout();
             this.SuspendLayout();
@@ -484,7 +483,7 @@ namespace HyperGTS
             this.BT_GTS.TabIndex = 6;
             this.BT_GTS.Text = "START GTS";
             this.BT_GTS.UseVisualStyleBackColor = true;
-            this.BT_GTS.Click += new System.EventHandler(this.Button1Click);
+            this.BT_GTS.Click += new System.EventHandler(this.BtGtsClick);
             // 
             // LB_GTS_Log
             // 
@@ -509,20 +508,20 @@ namespace HyperGTS
             this.FBD_GTS_SendFolder.Description = "Select the Folder where the .pkm are in:";
             this.FBD_GTS_SendFolder.ShowNewFolderButton = false;
             // 
-            // LL_GDS_clearLog
+            // GB_GDS
             // 
-            this.LL_GDS_clearLog.Controls.Add(this.BT_GDSOPTIONS);
-            this.LL_GDS_clearLog.Controls.Add(this.L_DNS_clearLog);
-            this.LL_GDS_clearLog.Controls.Add(this.BT_GDSUSRMGR);
-            this.LL_GDS_clearLog.Controls.Add(this.LB_GDS_Log);
-            this.LL_GDS_clearLog.Controls.Add(this.BT_STOPGDS);
-            this.LL_GDS_clearLog.Controls.Add(this.BT_STARTGDS);
-            this.LL_GDS_clearLog.Location = new System.Drawing.Point(443, 9);
-            this.LL_GDS_clearLog.Name = "LL_GDS_clearLog";
-            this.LL_GDS_clearLog.Size = new System.Drawing.Size(458, 298);
-            this.LL_GDS_clearLog.TabIndex = 2;
-            this.LL_GDS_clearLog.TabStop = false;
-            this.LL_GDS_clearLog.Text = "Global Distribution Server (GDS)";
+            this.GB_GDS.Controls.Add(this.BT_GDSOPTIONS);
+            this.GB_GDS.Controls.Add(this.LL_GDS_clearLog);
+            this.GB_GDS.Controls.Add(this.BT_GDSUSRMGR);
+            this.GB_GDS.Controls.Add(this.LB_GDS_Log);
+            this.GB_GDS.Controls.Add(this.BT_STOPGDS);
+            this.GB_GDS.Controls.Add(this.BT_STARTGDS);
+            this.GB_GDS.Location = new System.Drawing.Point(443, 9);
+            this.GB_GDS.Name = "GB_GDS";
+            this.GB_GDS.Size = new System.Drawing.Size(458, 298);
+            this.GB_GDS.TabIndex = 2;
+            this.GB_GDS.TabStop = false;
+            this.GB_GDS.Text = "Global Distribution Server (GDS)";
             // 
             // BT_GDSOPTIONS
             // 
@@ -534,16 +533,16 @@ namespace HyperGTS
             this.BT_GDSOPTIONS.UseVisualStyleBackColor = true;
             this.BT_GDSOPTIONS.Click += new System.EventHandler(this.BtGdsoptionsClick);
             // 
-            // L_DNS_clearLog
+            // LL_GDS_clearLog
             // 
-            this.L_DNS_clearLog.AutoSize = true;
-            this.L_DNS_clearLog.Location = new System.Drawing.Point(6, 68);
-            this.L_DNS_clearLog.Name = "L_DNS_clearLog";
-            this.L_DNS_clearLog.Size = new System.Drawing.Size(78, 13);
-            this.L_DNS_clearLog.TabIndex = 4;
-            this.L_DNS_clearLog.TabStop = true;
-            this.L_DNS_clearLog.Text = "Clear GDS Log";
-            this.L_DNS_clearLog.LinkClicked += new System.Windows.Forms.LinkLabelLinkClickedEventHandler(this.LDnsClearLogLinkClicked);
+            this.LL_GDS_clearLog.AutoSize = true;
+            this.LL_GDS_clearLog.Location = new System.Drawing.Point(6, 68);
+            this.LL_GDS_clearLog.Name = "LL_GDS_clearLog";
+            this.LL_GDS_clearLog.Size = new System.Drawing.Size(78, 13);
+            this.LL_GDS_clearLog.TabIndex = 4;
+            this.LL_GDS_clearLog.TabStop = true;
+            this.LL_GDS_clearLog.Text = "Clear GDS Log";
+            this.LL_GDS_clearLog.LinkClicked += new System.Windows.Forms.LinkLabelLinkClickedEventHandler(this.LlGdsClearLogLinkClicked);
             // 
             // BT_GDSUSRMGR
             // 
@@ -740,7 +739,7 @@ namespace HyperGTS
             this.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font;
             this.ClientSize = new System.Drawing.Size(913, 540);
             this.Controls.Add(this.GB_CREDITS);
-            this.Controls.Add(this.LL_GDS_clearLog);
+            this.Controls.Add(this.GB_GDS);
             this.Controls.Add(this.groupBox3);
             this.Controls.Add(this.groupBox2);
             this.DoubleBuffered = true;
@@ -753,14 +752,14 @@ namespace HyperGTS
             this.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen;
             this.Text = "Complete Distribution System";
             this.FormClosing += new System.Windows.Forms.FormClosingEventHandler(this.FormHyperGtsFormClosing);
-            this.Load += new System.EventHandler(this.Form1Load);
+            this.Load += new System.EventHandler(this.FormHyperGtsLoad);
             this.groupBox2.ResumeLayout(false);
             this.groupBox2.PerformLayout();
             this.groupBox1.ResumeLayout(false);
             this.GB_DM.ResumeLayout(false);
             this.GB_DM.PerformLayout();
-            this.LL_GDS_clearLog.ResumeLayout(false);
-            this.LL_GDS_clearLog.PerformLayout();
+            this.GB_GDS.ResumeLayout(false);
+            this.GB_GDS.PerformLayout();
             this.groupBox3.ResumeLayout(false);
             this.groupBox3.PerformLayout();
             this.GB_CREDITS.ResumeLayout(false);
@@ -871,7 +870,7 @@ namespace HyperGTS
         private System.Windows.Forms.RadioButton RB_GTS_SendFolder;
         private System.Windows.Forms.FolderBrowserDialog FBD_GTS_SendFolder;
         private System.Windows.Forms.CheckBox CB_RANDOMIZE;
-        private System.Windows.Forms.GroupBox LL_GDS_clearLog;
+        private System.Windows.Forms.GroupBox GB_GDS;
 		private System.Windows.Forms.Button BT_STARTGDS;
 		private System.Windows.Forms.Button BT_STOPGDS;
 		private System.Windows.Forms.ListBox LB_GDS_Log;
@@ -884,7 +883,7 @@ namespace HyperGTS
 		private System.Windows.Forms.Button BT_STOPDNS;
 		private System.Windows.Forms.Button BT_STARTDNS;
 		private System.Windows.Forms.LinkLabel LL_DNS_clearLog;
-		private System.Windows.Forms.LinkLabel L_DNS_clearLog;
+		private System.Windows.Forms.LinkLabel LL_GDS_clearLog;
 		private System.Windows.Forms.Button BT_GDSOPTIONS;
         private System.Windows.Forms.Label LB_POKEMON;
         private System.Windows.Forms.GroupBox GB_DM;
