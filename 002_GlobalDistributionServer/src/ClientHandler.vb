@@ -57,7 +57,6 @@ Public Class ClientHandler
                 store.IP = temp.IP
                 store.ChatName = temp.Username
                 x.Add(store)
-                temp = Nothing
             Next
         End SyncLock
         Return x
@@ -244,8 +243,7 @@ Public Class ClientHandler
     Public Sub SendSpecificMessage(ByVal IP As String, ByVal data As Object)
         Dim temp As New Threading.Thread(AddressOf ThreadedSpecificMessage)
         temp.IsBackground = True
-        Dim temp2 = temp
-        temp2.Start(New ThreadedMessageData With {.IP = IP, .Data = data})
+        temp.Start(New ThreadedMessageData With {.IP = IP, .Data = data})
     End Sub
 
     Public Sub SendMessageToAll(ByVal data As Object)
@@ -350,24 +348,24 @@ Public Class ClientHandler
 
             Try 'Blanket try catch, should only return on an error
                 While True 'Loops forever until the Tcp died
-                    Dim bytes As Object = New BinaryFormatter With {.Binder = New MessageBinder}.Deserialize(m_Client.GetStream)
+                    Dim received As Object = New BinaryFormatter With {.Binder = New MessageBinder}.Deserialize(m_Client.GetStream)
 
                     'Check for a chat message first.
-                    If bytes.GetType Is GetType(IndividualPerson) Then
-                        Dim sendingallow As IndividualPerson = bytes
-                        If sendingallow.login = False AndAlso Loggedin Then
+                    If received.GetType Is GetType(IndividualPerson) Then
+                        Dim chatRequest As IndividualPerson = received
+                        If chatRequest.login = False AndAlso Loggedin Then
                             RaiseEvent ChatInformation(Me, New IndividualPerson With {.person = Username, .login = False}) 'LOGOUT
                             Username = String.Empty
-                        ElseIf sendingallow.login = Join Then
+                        ElseIf chatRequest.login = Join Then
                             If Loggedin = False Then 'Make sure the client hasn't logged in already
-                                Username = sendingallow.person
-                                RaiseEvent ChatInformation(Me, sendingallow) 'LOGIN
+                                Username = chatRequest.person
+                                RaiseEvent ChatInformation(Me, chatRequest) 'LOGIN
                             End If
                         End If
 
                     Else
 
-                        RaiseEvent Message(Me, bytes)
+                        RaiseEvent Message(Me, received)
 
                     End If
                 End While

@@ -48,7 +48,7 @@ Public Class Form_Options
         CTS.RefreshSearcher()
     End Sub
 
-    Private Sub Button1_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles btn_print.MouseEnter
+    Private Sub btn_print_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles btn_print.MouseEnter
         rtb_descriptions.Text = "Print to the log the size of the Search Engine."
     End Sub
 

@@ -75,8 +75,8 @@ Partial Public Class GDS
     End Sub
 
     Public Sub ShowClientManager()
-        Dim NewOptions As New Form_ClientManager(ClientHandler)
-        NewOptions.Show()
+        Dim NewClientManager As New Form_ClientManager(ClientHandler)
+        NewClientManager.Show()
     End Sub
 
     Public Sub CreateTextFiles()
@@ -234,8 +234,8 @@ Partial Public Class GDS
             Select Case InformationRequest.KeyOption
                 Case DLL.RequestPokemonInformation.Options.UI
                     Log(String.Format("{0} is requesting more information on {1}", IP, InformationRequest.ID))
-                    Dim PokemonReader As New PokemonTextReader(SearchHandler.ReturnFilePath(InformationRequest.ID))
-                    Dim PokemonStructureReader As New PokemonReader(PokemonReader.Path)
+                    Dim TextReader As New PokemonTextReader(SearchHandler.ReturnFilePath(InformationRequest.ID))
+                    Dim PokemonStructureReader As New PokemonReader(TextReader.Path)
                     Dim Information As DLL.Information = PokemonStructureReader.ReturnPokemonStructure
                     Information.InternalID = InformationRequest.ID
                     ClientHandler.SendSpecificMessage(IP, Information)
@@ -243,11 +243,10 @@ Partial Public Class GDS
                 Case DLL.RequestPokemonInformation.Options.DP
                     Log(String.Format("{0} wants to download a Pokemon with the ID: {1}", IP, InformationRequest.ID))
                     Dim PokemonData As New DLL.PokemonData
-                    Dim PokemonReader As New PokemonTextReader(SearchHandler.ReturnFilePath(InformationRequest.ID))
-                    Dim PokemonRaw As Byte() = IO.File.ReadAllBytes(PokemonReader.Path)
-                    PokemonData.PokemonData = PokemonRaw
+                    Dim TextReader As New PokemonTextReader(SearchHandler.ReturnFilePath(InformationRequest.ID))
+                    PokemonData.PokemonData = IO.File.ReadAllBytes(TextReader.Path)
                     PokemonData.ID = InformationRequest.ID
-                    PokemonData.PokemonName = PokemonReader.Name
+                    PokemonData.PokemonName = TextReader.Name
                     ClientHandler.SendSpecificMessage(IP, PokemonData)
 
             End Select

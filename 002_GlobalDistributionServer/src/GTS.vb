@@ -176,12 +176,12 @@ Public Class GTS
         RemoveHandler client.Completed, AddressOf SocketHandler
         _readyToAccept = True
         If Not client.SocketError = SocketError.Success Then Exit Sub
-        Dim _newsocket As Socket = client.AcceptSocket
+        Dim newSocket As Socket = client.AcceptSocket
         client.Dispose()
         Dim clientThread As New Thread(AddressOf Me.ThreadPoolHandler)
         clientThread.IsBackground = True
 
-        clientThread.Start(_newsocket)
+        clientThread.Start(newSocket)
     End Sub
     Private Sub ThreadPoolHandler(ByVal sock As Socket)
         Try
@@ -211,7 +211,6 @@ Public Class GTS
 
         If File.Exists(currentDataFileName) Then
 
-            bin = Nothing
             bin = File.ReadAllBytes(currentDataFileName)
             pokemon = HyperGTS.Pokemon.EncryptPokemon(bin.Clone)
 
@@ -292,7 +291,6 @@ Public Class GTS
         Array.Copy(bin, &HC, header, 48, 2)
 
         pokemon = New Byte(291) {}
-        Array.Resize(pokemon, &H124)
         Array.Copy(header, 0, pokemon, &HEC, &H38)
 
         Return pokemon
@@ -335,9 +333,8 @@ Public Class GTS
         Return New Response(str)
     End Function
     Private Shared Function RandStr(ByVal len As Integer) As String
-        Dim myString As String = Nothing
+        Dim myString As String = ""
         Dim C As String = "ABCDEFGHIJKLMNOPQRSTUVWXYZabcdefghijklmnopqrstuvwxyz0123456789"
-        myString = ""
         Dim RanNumGen As New Random()
         For i = 1 To len
             myString = myString + C(RanNumGen.Next(0, C.Length))
@@ -351,14 +348,13 @@ Public Class GTS
         If BitConverter.IsLittleEndian Then seed_tab.Reverse()
         Dim data_2 As Byte() = ArrayToList(data).GetRange(4, data.Length - 4).ToArray()
 
-        Dim ENCryption_Key As UInt32 = BitConverter.ToUInt32(seed_tab.ToArray(), 0)
-        Dim seed As UInt32 = CUInt((ENCryption_Key Xor &H4A3B2C1D))
+        Dim EncryptionKey As UInt32 = BitConverter.ToUInt32(seed_tab.ToArray(), 0)
+        Dim seed As UInt32 = CUInt((EncryptionKey Xor &H4A3B2C1D))
 
         Return Stream_decipher(data_2, New HyperGTS.GTS_PRNG(seed)).ToArray()
     End Function
     Private Function Stream_decipher(ByVal data As Byte(), ByVal keystream As HyperGTS.GTS_PRNG) As List(Of Byte)
-        Dim res As List(Of Byte) = Nothing
-        res = New List(Of Byte)
+        Dim res As New List(Of Byte)
         For Each b As Byte In data
             res.Add(CByte(((b Xor keystream.NextNum()) And &HFF)))
         Next
@@ -398,12 +394,12 @@ Public Class GTS
 
         sock = args.sock
         req = args.req
-        pid = CStr(req.getvars("pid"))
+        pid = req.getvars("pid")
 
         If req.getvars.Count = 1 Then
             ret = RandStr(32)
         Else
-            Dim b64data As String = CStr(req.getvars("data"))
+            Dim b64data As String = req.getvars("data")
             Dim unurl64data As String = b64data.Replace("-", "+").Replace("_", "/")
             Dim data As Byte() = Convert.FromBase64String(unurl64data)
 
@@ -466,11 +462,11 @@ Public Class GTS
                     End If
 
                 Case "get"
-                    Log("Get from " & sk.RemoteEndPoint.ToString.Split(":")(0))
+                    Log("Get from " & ipaddr)
                     If File.Exists(currentDataFileName) Then x = GetBin(currentDataFileName)
 
                 Case "return"
-                    Log("Return from " & sk.RemoteEndPoint.ToString.Split(":")(0))
+                    Log("Return from " & ipaddr)
 
                 Case "delete"
 
@@ -510,12 +506,12 @@ Public Class GTS
 
                     Dim pkm_data As Byte() = HyperGTS.Pokemon.DecryptPokemon(enc)
                     Dim pkm As New PokeHack.Pokemon(pkm_data)
-                    Log(" A " + pkm.Name + " has been uploaded by " + sk.RemoteEndPoint.ToString().Split(":")(0) + ".")
+                    Log(" A " + pkm.Name + " has been uploaded by " + ipaddr + ".")
                     Log("It is a " + pkm.Gender.ToString() + ". Level: " + CUInt(pkm.Level).ToString())
 
                     If DistributionMode = ModeType.Receive Then
                         'put file in the working folder
-                        _hi.CreatePokemonDataFromUploaded(pkm_data, sk.RemoteEndPoint.ToString().Split(":")(0))
+                        _hi.CreatePokemonDataFromUploaded(pkm_data, ipaddr)
 
                     Else
 
@@ -541,9 +537,7 @@ Public Class GTS
 
             End Select
 
-            Dim Dest_enc As Text.Encoding
-            Dest_enc = Text.Encoding.GetEncoding("iso-8859-1")
-            ret = Dest_enc.GetString(x)
+            ret = Text.Encoding.GetEncoding("iso-8859-1").GetString(x)
 
         End If
 

@@ -7,8 +7,6 @@ Public Class GlobalDistributionException
 
     Public Sub New(ByVal stacktrace As String)
         _Origin = String.Empty
-        _StackTrace = String.Empty
-
         _StackTrace = stacktrace
     End Sub
 

@@ -74,20 +74,18 @@ Public Class HyperInteract
     End Function
 
     Public Sub CreatePokemonDataFromUploaded(data As Byte(), IP As String)
-        Dim FoundHandler As New SearchHandler
-        Dim theHandler As New PokemonHandler(FoundHandler)
+        Dim Searcher As New SearchHandler
+        Dim PokemonHandler As New PokemonHandler(Searcher)
 
         Dim PkmData As New DLL.PokemonData
-        PkmData.ID = theHandler.CalculateID(data)
+        PkmData.ID = PokemonHandler.CalculateID(data)
         PkmData.IP = IP
         PkmData.PokemonData = data
-        Dim pnk As New PokeHack.Pokemon(data)
-        If pnk.IsNicknamed Then PkmData.PokemonName = String.Format("{0}_{1}", pnk.Name, pnk.Nickname) Else PkmData.PokemonName = pnk.Name
-
-        pnk = Nothing
+        Dim Pkm As New PokeHack.Pokemon(data)
+        If Pkm.IsNicknamed Then PkmData.PokemonName = String.Format("{0}_{1}", Pkm.Name, Pkm.Nickname) Else PkmData.PokemonName = Pkm.Name
 
         ' Data whose ID is already stored is not written again.
-        If Not theHandler.CheckForExistingPokemon(PkmData.ID) Then theHandler.CreateNewPokemon(PkmData)
+        If Not PokemonHandler.CheckForExistingPokemon(PkmData.ID) Then PokemonHandler.CreateNewPokemon(PkmData)
 
     End Sub
 

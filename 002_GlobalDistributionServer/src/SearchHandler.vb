@@ -3,10 +3,10 @@ Imports System.Reflection
 
 ''' <summary>
 ''' Holds the index text files from CustomTextFiles and TextFiles, with all folders relative to the
-''' running assembly. BookList is the lock object for every access to the list.
+''' running assembly. TextFileList is the lock object for every access to the list.
 ''' </summary>
 Public Class SearchHandler
-    Private BookList As New List(Of String)
+    Private TextFileList As New List(Of String)
 
     ReadOnly Property AssemblyPath As String
         Get
@@ -53,18 +53,18 @@ Public Class SearchHandler
             Throw ex
         Else
             ' Custom entries come first, so lookups that stop at the first match prefer them.
-            BookList.AddRange(Directory.GetFiles(CustomTextFiles, "*.txt"))
-            BookList.AddRange(Directory.GetFiles(TextFiles, "*.txt"))
+            TextFileList.AddRange(Directory.GetFiles(CustomTextFiles, "*.txt"))
+            TextFileList.AddRange(Directory.GetFiles(TextFiles, "*.txt"))
         End If
     End Sub
 
     Public Function ReturnFilteredList(ByVal FilterName As String) As List(Of String)
         Dim ReturnList As New List(Of String)
 
-        SyncLock BookList
+        SyncLock TextFileList
             ' Every index file is opened on each call, so a file deleted since the last Refresh
             ' makes this throw.
-            For Each Pokemon As String In BookList
+            For Each Pokemon As String In TextFileList
                 Dim ReaderObject As New PokemonTextReader(Pokemon)
 
                 ' Contains is case-sensitive and stored names are lower case. A filter that trims
@@ -82,8 +82,8 @@ Public Class SearchHandler
     Public Function ReturnUnfilteredList() As List(Of String)
         Dim ReturnList As New List(Of String)
 
-        SyncLock BookList
-            For Each Pokemon As String In BookList
+        SyncLock TextFileList
+            For Each Pokemon As String In TextFileList
                 Dim ReaderObject As New PokemonTextReader(Pokemon)
 
                 ReturnList.Add(String.Format("{0}|{1}|{2}|{3}", ReaderObject.Name, ReaderObject.ID, ReaderObject.UploaderIP, ReaderObject.InternalName))
@@ -94,8 +94,8 @@ Public Class SearchHandler
     End Function
 
     Public Function CheckForExistingPokemon(ByVal ID As String) As Boolean
-        SyncLock BookList
-            For Each Pokemon As String In BookList
+        SyncLock TextFileList
+            For Each Pokemon As String In TextFileList
                 ' Compares file names only, without opening the files, because index files are
                 ' named "<ID>.txt".
                 If Path.GetFileNameWithoutExtension(Pokemon) = ID Then Return True
@@ -109,8 +109,8 @@ Public Class SearchHandler
     ''' matches.
     ''' </summary>
     Public Function ReturnFilePath(ByVal ID As String) As String
-        SyncLock BookList
-            For Each Pokemon As String In BookList
+        SyncLock TextFileList
+            For Each Pokemon As String In TextFileList
                 If New PokemonTextReader(Pokemon).ID = ID Then Return Pokemon
             Next
         End SyncLock
@@ -122,15 +122,15 @@ Public Class SearchHandler
     ''' Clears and refills under the lock so other calls never see a half-built list.
     ''' </summary>
     Public Sub Refresh()
-        SyncLock BookList
-            BookList.Clear()
+        SyncLock TextFileList
+            TextFileList.Clear()
 
-            BookList.AddRange(Directory.GetFiles(CustomTextFiles, "*.txt"))
-            BookList.AddRange(Directory.GetFiles(TextFiles, "*.txt"))
+            TextFileList.AddRange(Directory.GetFiles(CustomTextFiles, "*.txt"))
+            TextFileList.AddRange(Directory.GetFiles(TextFiles, "*.txt"))
         End SyncLock
     End Sub
 
     Public Function ReturnCount() As Integer
-        Return BookList.Count
+        Return TextFileList.Count
     End Function
 End Class
