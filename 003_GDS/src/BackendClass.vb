@@ -2,7 +2,6 @@ Imports System.Net.Sockets
 Imports System
 Imports System.Security.Cryptography
 Imports System.Runtime.Serialization.Formatters.Binary
-Imports System.Net.Sockets.TcpListener
 Imports System.IO
 Imports System.Text
 Imports System.Threading
@@ -60,11 +59,10 @@ Public Class BackendClass
         RaiseEvent IncomingInformation(Me, info)
     End Sub
     Protected Overridable Sub OnConnectionAttempt(ByVal IA As IAsyncResult)
-        Dim b As Boolean = True
         Select Case TcpClient.Connected
-            Case b = False
+            Case False
                 OnConnectionFailed(New Exception("The server is offline or unavailable!"))
-            Case b = True
+            Case True
                 OnConnectionEstablished()
         End Select
 
@@ -103,8 +101,8 @@ Public Class BackendClass
                 formatted = binaryFormater.Deserialize(TcpClient.GetStream)
                 'Async to handle the object class's specific handler :)
                 'This is why the message argument was not used here because technically any message type can be passed through
-                Dim moo = New Threading.Thread(AddressOf GeneralHandling) With {.IsBackground = True}
-                moo.Start(formatted)
+                Dim handler = New Threading.Thread(AddressOf GeneralHandling) With {.IsBackground = True}
+                handler.Start(formatted)
 
             Loop
         Catch ex As Exception
@@ -117,14 +115,14 @@ Public Class BackendClass
         'handle the object pass-through
         If obj.GetType Is GetType(MessageStructure) Then
 
-            Dim c As MessageStructure = CType(obj, MessageStructure)
+            Dim message As MessageStructure = CType(obj, MessageStructure)
 
-            OnMessageReceived(c.Message)
+            OnMessageReceived(message.Message)
         End If
         If obj.GetType Is GetType(DLL.SearchResults) Then
-            Dim a As DLL.SearchResults = CType(obj, DLL.SearchResults)
-            Debug.WriteLine(a.Results)
-            OnSearchResultsReceived(a.Search, a.Results)
+            Dim results As DLL.SearchResults = CType(obj, DLL.SearchResults)
+            Debug.WriteLine(results.Results)
+            OnSearchResultsReceived(results.Search, results.Results)
         End If
         If obj.GetType Is GetType(DLL.Information) Then
             OnPokemonInfoReceived(CType(obj, DLL.Information))

@@ -202,9 +202,9 @@ Public Class MainForm
 
         End If
     End Sub
-    Private Sub EnableStuff()
+    Private Sub EnableClient()
         If TabControl1.InvokeRequired Then
-            TabControl1.Invoke(New dEnableClient(AddressOf EnableStuff))
+            TabControl1.Invoke(New dEnableClient(AddressOf EnableClient))
         Else
             TabControl1.Enabled = True
         End If
@@ -279,7 +279,7 @@ Public Class MainForm
     Private Sub BC_ConnectionEstablished(ByVal sender As Object) Handles BC.ConnectionEstablished
         ' The tab control starts disabled, so nothing can be searched, uploaded or sent until the
         ' backend connects.
-        EnableStuff()
+        EnableClient()
         BC.SendMessage(New DLL.MessageStructure With {.Message = "0"})
     End Sub
     Private Sub BC_ConnectionFailed(ByVal sender As Object, ByVal ex As System.Exception) Handles BC.ConnectionFailed
@@ -381,7 +381,7 @@ Public Class MainForm
             LV_Search_pkm.Items.Clear()
             LV_Search_pkm.BeginUpdate()
             For Each info As String In data
-                Dim newinfo() As String = info.Split(CChar("|"))
+                Dim newinfo() As String = info.Split("|"c)
                 ' The Tag holds the id that the double-click handlers send back to request
                 ' details.
                 Dim viewitem As New ListViewItem With {.Text = newinfo(0), .Tag = newinfo(1)}
@@ -405,7 +405,7 @@ Public Class MainForm
             LV_Browse_pkm.Items.Clear()
             LV_Browse_pkm.BeginUpdate()
             For Each info As String In data
-                Dim newinfo() As String = info.Split(CChar("|"))
+                Dim newinfo() As String = info.Split("|"c)
                 Dim viewitem As New ListViewItem With {.Text = newinfo(0), .Tag = newinfo(1)}
                 With viewitem.SubItems
                     .Add(New ListViewItem.ListViewSubItem With {.Text = If(newinfo(2) = "127.0.0.1", "No", "Yes")})
@@ -515,7 +515,7 @@ Public Class MainForm
         If lb_users.SelectedItem IsNot Nothing AndAlso lb_users.SelectedItem.ToString <> String.Empty Then
             ' Entries have the form "name!code". For a two-part entry the prefix inserted into the
             ' message is the name alone.
-            Dim prenameraw() As String = lb_users.SelectedItem.ToString.Split(CChar("!"))
+            Dim prenameraw() As String = lb_users.SelectedItem.ToString.Split("!"c)
             Dim preName As String = String.Empty
             Debug.WriteLine(prenameraw.GetUpperBound(0))
             If prenameraw.GetUpperBound(0) > 1 Then

@@ -23,7 +23,7 @@ Public Class PokemonInfo
             tb_nickname.Text = If(.NickName = String.Empty, "No Nickname", .NickName)
             ' The value must lie within 1 to 497 or the NumericUpDown throws. EV fields allow 0 to
             ' 255, IV fields 0 to 31 and current stats 0 to 1560.
-            PD_Number.Value = CInt(.DexNumber)
+            PD_Number.Value = .DexNumber
             With .PkmEV
                 EV_atk.Value = CDec(.Attack)
                 EV_def.Value = CDec(.Defense)
@@ -101,7 +101,7 @@ Public Class PokemonInfo
     ''' <param name="sender">sender object</param>
     ''' <param name="e">click event arguments</param>
     ''' <remarks></remarks>
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_cancel.Click
+    Private Sub btn_cancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_cancel.Click
         Me.Close()
     End Sub
 
