@@ -349,14 +349,14 @@ Public Class GTS
         Dim data_2 As Byte() = ArrayToList(data).GetRange(4, data.Length - 4).ToArray()
 
         Dim EncryptionKey As UInt32 = BitConverter.ToUInt32(seed_tab.ToArray(), 0)
-        Dim seed As UInt32 = CUInt((EncryptionKey Xor &H4A3B2C1D))
+        Dim seed As UInt32 = CUInt(EncryptionKey Xor &H4A3B2C1D)
 
         Return Stream_decipher(data_2, New HyperGTS.GTS_PRNG(seed)).ToArray()
     End Function
     Private Function Stream_decipher(ByVal data As Byte(), ByVal keystream As HyperGTS.GTS_PRNG) As List(Of Byte)
         Dim res As New List(Of Byte)
         For Each b As Byte In data
-            res.Add(CByte(((b Xor keystream.NextNum()) And &HFF)))
+            res.Add(CByte((b Xor keystream.NextNum()) And &HFF))
         Next
         Return res
     End Function
@@ -507,7 +507,7 @@ Public Class GTS
                     Dim pkm_data As Byte() = HyperGTS.Pokemon.DecryptPokemon(enc)
                     Dim pkm As New PokeHack.Pokemon(pkm_data)
                     Log(" A " + pkm.Name + " has been uploaded by " + ipaddr + ".")
-                    Log("It is a " + pkm.Gender.ToString() + ". Level: " + CUInt(pkm.Level).ToString())
+                    Log("It is a " + pkm.Gender.ToString() + ". Level: " + pkm.Level.ToString())
 
                     If DistributionMode = ModeType.Receive Then
                         'put file in the working folder
@@ -533,7 +533,7 @@ Public Class GTS
                     spe = BitConverter.ToUInt16(bts, 0)
                     ss = HyperGTS.Pokemon.dPKMSpecies(spe)
 
-                    Log("Searched for: #" & CUInt(spe).ToString + " " + ss)
+                    Log("Searched for: #" & spe.ToString + " " + ss)
 
             End Select
 
